@@ -370,7 +370,7 @@ Module CasAPI
 
 
     Public Declare Function CasListReadersA Lib "casmcard.dll" (ByVal SCARDCONTEXT As Integer, _
-        ByVal mszGroups As String, ByVal mszReaders As String, ByRef pcchReaders As Integer ) As Integer
+        <MarshalAs(UnmanagedType.LPStr)> ByVal mszGroups As String, ByVal mszReaders As String, ByRef pcchReaders As Integer ) As Integer
     '  pcchGroups: buffer empty -> return required buffer size (including terminating NUL(s))
     '  mszGroups: 
     '  Points to a character string that indicates the application supported reader groups. 
