@@ -46,10 +46,15 @@ static void save_card(const unsigned char *card)
     }
 }
 
+static int connected(int hCard)
+{
+    return hCard != 0 && hCard == card_handle;
+}
+
 /* The connected card, or an error code. */
 static int open_card(int hCard, unsigned char *card)
 {
-    if (hCard == 0 || hCard != card_handle)
+    if (!connected(hCard))
         return SCARD_E_INVALID_HANDLE;
     return load_card(card) ? 0 : SCARD_W_REMOVED_CARD;
 }
@@ -91,7 +96,7 @@ int CasConnectA(int hContext, const char *szReader, int dwShareMode, int dwPrefe
 
 int CasDisconnect(int hCard, int dwDisposition)
 {
-    if (hCard == 0 || hCard != card_handle)
+    if (!connected(hCard))
         return SCARD_E_INVALID_HANDLE;
     card_handle = 0;
     verified = 0;
