@@ -29,6 +29,7 @@ Partial Public Class Form1
     Private CurrentCardState As Long
     Private ioRequest As CasAPI.SCARD_IO_REQUEST
     Dim Data(20) As Byte
+    Private DataRead As Boolean
     '---Description : Connect to the card in the reader named in the reader box.
     '---Input parameters : None
     '---Return Value : None
@@ -44,6 +45,7 @@ Partial Public Class Form1
         If (CurrentCardState = 1) Then
             ' the card isn't present, connect
             CurrentProtocol = 0
+            If (CardHandle <> 0) Then CasDisconnect(CardHandle, 3)
             CardHandle = 0
             Dim lRet As Integer
             lRet = CasConnectA(SCARDCONTEXT, CurrentReaderName, 2, 3, CardHandle, CurrentProtocol)
@@ -172,10 +174,10 @@ Partial Public Class Form1
 
             For i = 0 To length - 1
                 ' Each byte read is stored one lower for the next write, so a read value of &H41
-                ' is written back as &H40. A read byte of 0 makes this subtraction overflow the
-                ' Byte type, which raises an exception.
-                Data(i) = Data1(i) - 1
+                ' is written back as &H40, and a read byte of 0 as &HFF.
+                Data(i) = (Data1(i) - 1) And &HFF
             Next i
+            DataRead = True
         Else
             Output("SLE4442 Read Main Memory Fail")
         End If
@@ -192,8 +194,12 @@ Partial Public Class Form1
         length = 16
         address = 80
 
-        ' Writes the 16 bytes left in Data by the last successful read. If no read has run, Data
-        ' is still all zeros.
+        ' Writes the 16 bytes left in Data by the last successful read. If no read has run, it
+        ' writes nothing.
+        If (Not DataRead) Then
+            Output("SLE4442 Write Main Memory Fail")
+            Exit Sub
+        End If
         lRet = SLE4442_Update_Main_Memory(CardHandle, Data(0), address, length)
         If (lRet = 0) Then
             Output("SLE4442 Write Main Memory Success")

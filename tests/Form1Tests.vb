@@ -28,12 +28,12 @@ Public Class Form1Tests
         Next
     End Sub
 
-    ' 256 bytes of main memory (bytes 80 to 95 are 81 to 96), then the error counter with its
+    ' 256 bytes of main memory (bytes 80 to 96 are 0 to 16), then the error counter with its
     ' three tries and the PSC.
     Private Sub WriteCard(psc As Byte)
         Dim card(259) As Byte
         For i = 0 To 255
-            card(i) = CByte(i Mod 255 + 1)
+            card(i) = CByte(i Mod 80)
         Next
         card(256) = 7
         card(257) = psc : card(258) = psc : card(259) = psc
@@ -102,10 +102,11 @@ Public Class Form1Tests
         Assert.Contains("SLE4442 Read Main Memory Success", Log())
         Assert.Contains("SLE4442 Write Main Memory Success", Log())
         Dim card = File.ReadAllBytes(CardPath)
-        For i = 80 To 95
-            Assert.Equal(i, card(i))
+        Assert.Equal(&HFF, card(80))
+        For i = 81 To 95
+            Assert.Equal(i - 81, card(i))
         Next
-        Assert.Equal(97, card(96))
+        Assert.Equal(16, card(96))
     End Sub
 
     <Fact>
