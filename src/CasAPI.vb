@@ -193,14 +193,10 @@ Module CasAPI
     Public Const SCARD_ATTR_CURRENT_IO_STATE = (SCARD_CLASS_ICC_STATE Or &H302)
     Public Const SCARD_ATTR_ATR_STRING = (SCARD_CLASS_ICC_STATE Or &H303)
     Public Const SCARD_ATTR_ICC_TYPE_PER_ATR = (SCARD_CLASS_ICC_STATE Or &H304)
-    ''' <summary>
-    ''' These four IDs are literals and not built from a class constant, so they do not follow the
-    ''' class-or-tag pattern above.
-    ''' </summary>
-    Public Const SCARD_ATTR_ESC_RESET = &H6A000
-    Public Const SCARD_ATTR_ESC_CANCEL = &H6A003
-    Public Const SCARD_ATTR_ESC_AUTHREQUEST = &H6A005
-    Public Const SCARD_ATTR_MAXINPUT = &H6A007
+    Public Const SCARD_ATTR_ESC_RESET = (SCARD_CLASS_VENDOR_DEFINED Or &HA000)
+    Public Const SCARD_ATTR_ESC_CANCEL = (SCARD_CLASS_VENDOR_DEFINED Or &HA003)
+    Public Const SCARD_ATTR_ESC_AUTHREQUEST = (SCARD_CLASS_VENDOR_DEFINED Or &HA005)
+    Public Const SCARD_ATTR_MAXINPUT = (SCARD_CLASS_VENDOR_DEFINED Or &HA007)
 
     ''' <summary>
     ''' With SCARD_CLASS_SYSTEM at &amp;H7FFF0000, these IDs run from &amp;H7FFF0001 to
@@ -324,7 +320,7 @@ Module CasAPI
 
 
     Public Declare Function CasReconnect Lib "casmcard.dll" (ByVal hCard As Integer, ByVal dwShareMode As Integer, ByVal dwPreferredProtocols As Integer, _
-            ByVal dwInitialization As Integer, ByRef pdwActiveProtocol As Object) As Integer
+            ByVal dwInitialization As Integer, ByRef pdwActiveProtocol As Integer) As Integer
 
 
     Public Declare Function CasDisconnect Lib "casmcard.dll" (ByVal hCard As Integer, ByVal dwDisposition As Integer) As Integer
@@ -686,7 +682,7 @@ Module CasAPI
     End Structure
 
 
-    Public Declare Function FormatMessageA Lib "kernel32" (ByVal dwFlags As Long, ByVal lpSources As Long, ByVal dwMessageId As Long, _
-        ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
+    Public Declare Function FormatMessageA Lib "kernel32" (ByVal dwFlags As Integer, ByVal lpSources As Integer, ByVal dwMessageId As Integer, _
+        ByVal dwLanguageId As Integer, ByVal lpBuffer As String, ByVal nSize As Integer, ByVal Arguments As Integer) As Integer
 
 End Module
