@@ -34,7 +34,7 @@ Partial Public Class Form1
     '---Input parameters : None
     '---Return Value : None
     '-----------------------
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectBtn.Click
+    Private Sub ConnectBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectBtn.Click
 
         CurrentReaderName = ReaderBox.Text
         ReaderState.szReader = CurrentReaderName & Chr(0)
@@ -132,7 +132,7 @@ Partial Public Class Form1
 
 
     '---Description : SLE4442Verify---
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SLE4442Verify.Click
+    Private Sub SLE4442Verify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SLE4442Verify.Click
         Dim lRet As Long
         Dim DataIn, DataIn1, DataIn2 As Byte
 
