@@ -39,22 +39,22 @@ Partial Public Class Form1
         CurrentReaderName = ReaderBox.Text
         ReaderState.szReader = CurrentReaderName & Chr(0)
         ReaderState.dwCurrentState = 0
-        ' Setting this to 1 makes the connect branch run on every click, whatever the card's
-        ' state.
-        CurrentCardState = 1
-        If (CurrentCardState = 1) Then
+        ' Setting this to SCARD_ABSENT makes the connect branch run on every click, whatever the
+        ' card's state.
+        CurrentCardState = SCARD_ABSENT
+        If (CurrentCardState = SCARD_ABSENT) Then
             ' the card isn't present, connect
             CurrentProtocol = 0
-            If (CardHandle <> 0) Then CasDisconnect(CardHandle, 3)
+            If (CardHandle <> 0) Then CasDisconnect(CardHandle, SCARD_EJECT_CARD)
             CardHandle = 0
             Dim lRet As Integer
-            lRet = CasConnectA(SCARDCONTEXT, CurrentReaderName, 2, 3, CardHandle, CurrentProtocol)
+            lRet = CasConnectA(SCARDCONTEXT, CurrentReaderName, SCARD_SHARE_SHARED, SCARD_PROTOCOL_Tx, CardHandle, CurrentProtocol)
             ' Shows the raw return code in hex on every attempt, success or failure.
             MsgBox(Hex(lRet))
             If (lRet = 0) Then
                 Output("Connected to the card Success")
                 ' A protocol value with the &H10 bit set is logged as a memory card.
-                If ((CurrentProtocol And 16) <> 0) Then
+                If ((CurrentProtocol And SCARD_PROTOCOL_SYNC) <> 0) Then
                     Output("The card is a memory card")
                 End If
             End If
@@ -84,7 +84,7 @@ Partial Public Class Form1
         Dim SCARD_SCOPE_USER As Integer = &H0
         Dim lRet As Integer
         SCARDCONTEXT = SCARD_SCOPE_USER
-        lRet = CasEstablishContext(2, 0, 0, SCARDCONTEXT)
+        lRet = CasEstablishContext(SCARD_SCOPE_SYSTEM, 0, 0, SCARDCONTEXT)
         If (lRet = 0) Then
             Output("Establish Context Success")
         Else
@@ -102,7 +102,7 @@ Partial Public Class Form1
         ReaderBox.Text = "CASTLES EZ100PU 0"
 
 
-        CurrentCardState = 0
+        CurrentCardState = SCARD_UNKNOWN
 
 
     End Sub
@@ -122,7 +122,7 @@ Partial Public Class Form1
     Private Sub DisconnectBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisconnectBtn.Click
         Dim lRet As Integer
         ' Uses the handle from the last connect. It is 0 if Connect has not yet been clicked.
-        lRet = CasDisconnect(CardHandle, 3)
+        lRet = CasDisconnect(CardHandle, SCARD_EJECT_CARD)
         If (lRet = 0) Then
             Output("Disconnected to the card Success")
         Else
