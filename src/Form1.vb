@@ -71,7 +71,7 @@ Partial Public Class Form1
     '       Parameters : String to display on screen
     Private Sub Output(ByVal strs As String)
         ' Appends a line each time, so the log keeps growing until the form closes.
-        ReturnData.Text += strs & "" & vbCrLf
+        ReturnData.Text += strs & vbCrLf
     End Sub
 
     '---Description : Form is loaded.
@@ -81,7 +81,6 @@ Partial Public Class Form1
     '---------------------------------------
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim SCARD_SCOPE_USER As Integer = &H0
         Dim lRet As Integer
         SCARDCONTEXT = SCARD_SCOPE_USER
         lRet = CasEstablishContext(SCARD_SCOPE_SYSTEM, 0, 0, SCARDCONTEXT)
@@ -92,8 +91,6 @@ Partial Public Class Form1
         End If
         ReadersName = ""
         ReadersNameLength = Len(ReadersName)
-        Dim bRet As Boolean
-        bRet = False
 
 
         lRet = CasListReadersA(SCARDCONTEXT, vbNullString, ReadersName, ReadersNameLength)
@@ -153,7 +150,7 @@ Partial Public Class Form1
     Private Sub SLE4442ReadMainBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SLE4442ReadMainBtn.Click
 
         Dim lRet As Long
-        Dim address, length, temp_sw12, temp_len As Long
+        Dim address, length As Long
         Dim i As Integer
 
 
@@ -163,13 +160,10 @@ Partial Public Class Form1
 
         length = 16
         address = 80
-        temp_len = length
-        lRet = SLE4442_Read_Main_Memory(CardHandle, Data1(0), address, temp_len)
+        lRet = SLE4442_Read_Main_Memory(CardHandle, Data1(0), address, length)
         ' The loop below uses the count from after the call, so it copies only as many bytes as
         ' the read reports.
-        length = temp_len
-        temp_sw12 = lRet
-        If (temp_sw12 = 0) Then
+        If (lRet = 0) Then
             Output("SLE4442 Read Main Memory Success")
 
             For i = 0 To length - 1
